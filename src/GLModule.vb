@@ -81,6 +81,33 @@ Module GLModule
         End If
     End Function
 
+    Public Function GetSalesUnits() As DataTable
+        Return getdata(DBFunctions.dsnCompType, dsnCompStr, "select sunitcode,sunitdesc from glsalesunits where (iscancel is null or iscancel<=0) order by sunitdesc")
+    End Function
+
+    Public Function GetLocations() As DataTable
+        Return getdata(DBFunctions.dsnCompType, dsnCompStr, "select locacode,locadesc from icloca where (iscancel is null or iscancel<=0) order by locadesc")
+    End Function
+
+    Public Function GetSalePersons() As DataTable
+        Return getdata(DBFunctions.dsnCompType, dsnCompStr, "select acctcode,acctdesc from glsalepersons where (iscancel is null or iscancel<=0) order by acctdesc")
+    End Function
+
+    ''' <summary>
+    ''' The item's average cost: the cost value of its stock lines in the branch over their
+    ''' quantity, the given document left out; 0 when there is no quantity.
+    ''' </summary>
+    Public Function GetCostRate(ByVal mbrancode As Double, ByVal mitemcode As Double, ByVal mvochtype As String, ByVal mvochno As String) As Double
+        Dim qry As String
+        Dim dt As DataTable
+        qry = "select sum(isnull(dramount,0)-isnull(cramount,0)) as costamnt,sum(isnull(drqty,0)-isnull(crqty,0)) as costqty "
+        qry &= "from ictran" & sYearTag & " where (iscancel is null or iscancel<=0) and stcktran=1 "
+        qry &= "and brancode=@p0 and itemcode=@p1 and not(vochtype=@p2 and vochno=@p3)"
+        dt = getdata(DBFunctions.dsnCompType, dsnCompStr, qry, mbrancode, mitemcode, mvochtype, mvochno)
+        If dt.Rows.Count <= 0 OrElse IsDBNull(dt.Rows(0)("costqty")) Then Return 0
+        Return calcDiv(Val(dt.Rows(0)("costamnt")), Val(dt.Rows(0)("costqty")))
+    End Function
+
     Public Function GetLevels() As DataTable
         Return getdata(DBFunctions.dsnCompType, dsnCompStr, "select acctcode,acctdesc from glaccts where ctrldetl=1 and (iscancel is null or iscancel<=0) order by acctdesc")
     End Function

@@ -55,7 +55,7 @@ Partial Public Class OEUpdtSRT
             misErrors = misErrors + 1
         End If
         If misErrors <= 0 And Len(Trim(locaprefix.Text)) <= 0 Then
-            MsgBox("Invalid Sales Unit Prefix, Document cannot be Saved!", MsgBoxStyle.OkOnly, "WARNING")
+            MsgBox("Invalid Store Prefix, Document cannot be Saved!", MsgBoxStyle.OkOnly, "WARNING")
             misErrors = misErrors + 1
         End If
         If misErrors > 0 Then

@@ -23,12 +23,12 @@ Partial Public Class OEUpdtSRT
                 ' looks up code 0.
                 mQuery += "and itemcode=" & Val(DataGridView1.CurrentRow.Cells("itemcode").Value) & " "
                 Dim icitems As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
-                mErrMessage = " "
+                txtMessage.Text = " "
                 If icitems.Rows.Count <= 0 Then
                     ' A blank code, such as a closed picker, leaves the row as it is without an
                     ' error.
                     If Len(Trim(DataGridView1.CurrentRow.Cells("itemcode").Value)) > 0 Then
-                        mErrMessage = "Invalid Code, please enter a valid one!"
+                        txtMessage.Text = "Invalid Code, please enter a valid one!"
                         .CurrentCell.Selected = True
                         Beep()
                     End If
@@ -36,7 +36,7 @@ Partial Public Class OEUpdtSRT
                     If IsDBNull(icitems.Rows(0).Item("itemcode")) Then
                         ' A null code on the grid's last row, the new row, is not reported.
                         If Len(Trim(DataGridView1.CurrentRow.Cells("itemcode").Value)) > 0 And e.RowIndex <> .Rows.Count - 1 Then
-                            mErrMessage = "Invalid Code, please enter a valid one!"
+                            txtMessage.Text = "Invalid Code, please enter a valid one!"
                             .CurrentCell.Selected = True
                             Beep()
                         End If

@@ -184,7 +184,7 @@ Partial Public Class OEUpdtSRT
                         ' A negative rate exits before recalculation and before RefrTotal, so the
                         ' row keeps its earlier amounts and the totals are not refreshed.
                         If Val(DataGridView1.CurrentRow.Cells("rate").Value) < 0 Then
-                            mErrMessage = "Negative Rate is not allowed!"
+                            txtMessage.Text = "Negative Rate is not allowed!"
                             .CurrentCell.Selected = True
                             Beep()
                             Exit Sub

@@ -134,7 +134,7 @@ Partial Public Class OEUpdtSRT
             packsize.Text = Val(dt.Rows(0).Item("packsize"))
         End If
         If Not IsDBNull(dt.Rows(0).Item("measunit")) Then
-            measunit.Text = Val(dt.Rows(0).Item("measunit"))
+            measunit.Text = Trim(dt.Rows(0).Item("measunit"))
         End If
 
         ' Errors while reading the packing unit are ignored, so a bad value leaves the box

@@ -1,18 +1,19 @@
 -- The tables and columns that the SQL of TELREREN names, in types that SQL Server and PostgreSQL
 -- both take. Dates written by the code as 'yyyyMMdd hh:mm' text (entrdate, updtdate, cancdate)
 -- are text; adposting.postdate is 'yyyyMMdd' text.
+-- The codes that the lists choose by (sunitcode, locacode) are float, as the form sets them from Val.
 
 create table adbranches (brancode int, branname varchar(60), iscancel int);
 
 create table adposting (brancode int, postdate varchar(8));
 
-create table glsalesunits (sunitcode int, sunitdesc varchar(60), sunitprefix varchar(5), sunitbrief varchar(20),
+create table glsalesunits (sunitcode float, sunitdesc varchar(60), sunitprefix varchar(5), sunitbrief varchar(20),
   address varchar(200), ntnno varchar(30), gstno varchar(30), srbno varchar(30), telno varchar(30), emailid varchar(60),
   mobileno varchar(30), city varchar(40), country varchar(40), iscancel int);
 
 create table glsalepersons (acctcode varchar(20), acctdesc varchar(60), iscancel int);
 
-create table icloca (locacode int, locadesc varchar(60), locaprefix varchar(5), iscancel int);
+create table icloca (locacode float, locadesc varchar(60), locaprefix varchar(5), iscancel int);
 
 create table glacctgroup (acctgroup varchar(40));
 

@@ -227,6 +227,5 @@ Public Class JobTests
         f.refno.Focus()
         Dim processCmdKey = GetType(OEUpdtSRT).GetMethod("ProcessCmdKey", BindingFlags.NonPublic Or BindingFlags.Instance)
         Assert.True(processCmdKey.Invoke(f, {Message.Create(f.refno.Handle, &H100, New IntPtr(Keys.Enter), IntPtr.Zero), Keys.Enter}))
-        f.cmdSav.GetCurrentParent().Focus()
     End Sub
 End Class

@@ -27,6 +27,7 @@ Public Module HelpModule
         Dim grid As New DataGridView With {.Name = "grid", .Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False, .SelectionMode = DataGridViewSelectionMode.FullRowSelect, .DataSource = dt.DefaultView}
         frm.Controls.Add(grid)
         frm.Controls.Add(find)
+        frm.ActiveControl = find
         ' Each typed letter keeps the rows whose columns hold the text anywhere.
         AddHandler find.TextChanged, Sub()
                                          Dim mText As String = Replace(Replace(Replace(Replace(find.Text, "'", "''"), "[", "[[]"), "*", "[*]"), "%", "[%]")
@@ -38,7 +39,8 @@ Public Module HelpModule
                                      End Sub
         AddHandler grid.CellDoubleClick, Sub() frm.DialogResult = DialogResult.OK
         AddHandler frm.KeyDown, Sub(sender As Object, e As KeyEventArgs)
-                                    If e.KeyCode = Keys.Enter Then frm.DialogResult = DialogResult.OK
+                                    ' Handled, so that the grid does not move to the next row before the window closes.
+                                    If e.KeyCode = Keys.Enter Then frm.DialogResult = DialogResult.OK : e.Handled = True
                                     If e.KeyCode = Keys.Escape Then frm.DialogResult = DialogResult.Cancel
                                 End Sub
         Dim mResult As String = mdefault

@@ -140,6 +140,7 @@ tagmsts:
                 mQuery = mQuery & "telno='" & Trim(Replace(telno.Text, "'", "")) & "',"
                 mQuery = mQuery & "spercode='" & Replace(spercode.Text, "'", "''") & "',"
                 mQuery = mQuery & "sperdesc='" & Replace(sperdesc.Text, "'", "''") & "',"
+                mQuery = mQuery & "refno='" & Replace(refno.Text, "'", "''") & "',"
                 mQuery = mQuery & "cartamnt=" & Val(cartamnt.Text) & ","
                 mQuery = mQuery & "invdisca=" & Val(invdisca.Text) & ","
                 mQuery = mQuery & "invdiscp=" & Val(invdiscp.Text) & ","

@@ -28,8 +28,8 @@ Public Module Helpers
 
     ''' <summary>
     ''' Runs the action and answers each message box it raises with the reply, and the picker by
-    ''' typing pick into it and choosing the row left (or closing it when pick is Nothing). Gives
-    ''' back the texts of the message boxes and the picker's title.
+    ''' pressing the keys of pick and then Enter (or closing it when pick is Nothing). Gives back
+    ''' the texts of the message boxes and the picker's title.
     ''' </summary>
     Public Function Answer(ByVal action As Action, Optional ByVal reply As DialogResult = DialogResult.OK, Optional ByVal pick As String = Nothing) As List(Of String)
         Dim texts As New List(Of String)
@@ -42,8 +42,7 @@ Public Module Helpers
                                        Exit For
                                    ElseIf f.Name = "HelpForm" Then
                                        texts.Add(f.Text)
-                                       If pick IsNot Nothing Then f.Controls("find").Text = pick
-                                       f.DialogResult = If(pick Is Nothing, DialogResult.Cancel, DialogResult.OK)
+                                       If pick Is Nothing Then f.DialogResult = DialogResult.Cancel Else Press(f, pick & vbCr)
                                        Exit For
                                    End If
                                Next
@@ -54,6 +53,24 @@ Public Module Helpers
         t.Dispose()
         Return texts
     End Function
+
+    ''' <summary>
+    ''' Presses each key as the message loop hands it on: key down, then its character, to the
+    ''' control that holds the window's focus, through that control's own key handling.
+    ''' </summary>
+    Public Sub Press(ByVal frm As Form, ByVal keys As String)
+        Dim wndProc = GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance)
+        For Each ch As Char In keys
+            Dim c As Control = frm
+            While TypeOf c Is ContainerControl AndAlso CType(c, ContainerControl).ActiveControl IsNot Nothing
+                c = CType(c, ContainerControl).ActiveControl
+            End While
+            Dim vk As Integer = If(ch = "-"c, Windows.Forms.Keys.OemMinus, AscW(Char.ToUpper(ch)))
+            For Each m In {Message.Create(c.Handle, &H100, New IntPtr(vk), IntPtr.Zero), Message.Create(c.Handle, &H102, New IntPtr(AscW(ch)), IntPtr.Zero)}
+                If c.PreProcessControlMessage(m) <> PreProcessControlState.MessageProcessed Then wndProc.Invoke(c, {m})
+            Next
+        Next
+    End Sub
 
     ''' <summary>Types the value into the cell as a user does, which raises CellEndEdit.</summary>
     Public Sub EditCell(ByVal f As OEUpdtSRT, ByVal row As Integer, ByVal col As String, ByVal value As String)

@@ -89,9 +89,15 @@ Public Class JobTests
     <Fact>
     Public Sub Save_WritesHeaderLinesBatchesAndLedgerLinkThenShowsTheDocument()
         Dim f = OpenForm()
-        Assert.Empty(SaveNew(f, "1010010001", Line101, {102, 0, 12}))
+        f.cmdNew.PerformClick()
+        f.corrcode.Text = "1010010001"
+        f.refno.Text = "D'Souza 7"
+        AddLine(f, 101, 2, 3)
+        AddLine(f, 102, 0, 12)
+        Assert.Empty(Answer(Sub() f.cmdSav.PerformClick()))
         Assert.Equal("OW-CS-" & Format(Today, "yy") & "000001", f.vochno.Text)
-        Assert.Equal(1, Rows("select * from glmast where vochtype='SRT' and vochno=@p0 and corrcode='1010010001' and salesamnt=612.5", f.vochno.Text).Rows.Count)
+        Assert.Equal(1, Rows("select * from glmast where vochtype='SRT' and vochno=@p0 and corrcode='1010010001' and salesamnt=612.5 and refno='D''Souza 7'", f.vochno.Text).Rows.Count)
+        Assert.Equal("D'Souza 7", f.refno.Text)
         Assert.Equal(2, Rows("select * from ictran where vochno=@p0", f.vochno.Text).Rows.Count)
         Assert.Equal(3, Rows("select * from icbatchtran where vochno=@p0", f.vochno.Text).Rows.Count)
         Assert.Equal(4, Rows("select * from gltranlink where vochno=@p0", f.vochno.Text).Rows.Count)

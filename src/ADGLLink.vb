@@ -81,9 +81,10 @@ Module ADGLLink
 
         ' Old rows are flagged first and deleted only after all inserts for the type have run. The
         ' iscancel value, 1 for old and 0 for new, is the only thing that separates them at the
-        ' end.
+        ' end. INT_ADD and INT_LESS rows are written under type INT, so they are flagged as INT.
+        Dim mlinktype As String = IIf(m_vochtype = "INT_ADD" Or m_vochtype = "INT_LESS", "INT", m_vochtype)
         mQuery = "update gltran" & sYearTag & " set iscancel=1 "
-        mQuery = mQuery + "Where brancode=" & m_brancode & " and vochtype='" & m_vochtype & "' and vochno='" & m_vochno & "' "
+        mQuery = mQuery + "Where brancode=" & m_brancode & " and vochtype='" & mlinktype & "' and vochno='" & m_vochno & "' "
         mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
         If Not Len(Trim(mErrMessage)) = 0 Then
             MsgBox(mErrMessage & " - " & mQuery)
@@ -91,7 +92,7 @@ Module ADGLLink
         End If
 
         mQuery = "update gltranlink" & sYearTag & " set iscancel=1 "
-        mQuery = mQuery + "Where brancode=" & m_brancode & " and vochtype='" & m_vochtype & "' and vochno='" & m_vochno & "' "
+        mQuery = mQuery + "Where brancode=" & m_brancode & " and vochtype='" & mlinktype & "' and vochno='" & m_vochno & "' "
         mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
         If Not Len(Trim(mErrMessage)) = 0 Then
             MsgBox(mErrMessage & " - " & mQuery)
@@ -104,7 +105,7 @@ Module ADGLLink
             mRemarks = "TO RECORD PURCHASES "
 
             ' From here on the voucher type is INT. The ictran filter and the final deletes use
-            ' INT, not the INT_ADD value that the cancel step above matched on.
+            ' INT, as the cancel step above did.
             m_vochtype = "INT"
             mQuery = "Insert Into gltranlink" & sYearTag & "(brancode,vochtype,vochno,vochdate,tranno,"
             mQuery = mQuery + "dracctcode,cracctcode,dramount,cramount,drremarks,crremarks,refno,iscancel) "
@@ -169,8 +170,8 @@ Module ADGLLink
 
             If Len(Trim(mErrMessage)) <= 0 Then
                 ' DSP and STO debit conscode and credit purccode; RET and STI swap the two. Rows
-                ' are grouped per voucher and conscode, so one line is written for each
-                ' consumption code, each with tranno 1.
+                ' are grouped per voucher, conscode and purccode, so one line is written for
+                ' each pair of codes, each with tranno 1.
                 If m_vochtype = "DSP" Or m_vochtype = "STO" Then
                     mtranno = mtranno + 1
 
@@ -189,7 +190,7 @@ Module ADGLLink
                     mQuery = mQuery + "left join icitemctrl" & sYearTag & " d on d.ctrlcode=c.ctrlcode "
                     mQuery = mQuery + "where (b.iscancel Is null Or b.iscancel<=0) "
                     mQuery = mQuery + "And b.brancode=" & m_brancode & " and b.vochtype='" & m_vochtype & "' and b.vochno='" & m_vochno & "' "
-                    mQuery = mQuery + "group by b.brancode,b.vochtype,b.vochno,b.vochdate,d.conscode,a.vochno "
+                    mQuery = mQuery + "group by b.brancode,b.vochtype,b.vochno,b.vochdate,d.conscode,d.purccode,a.vochno "
 
                     mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                     If Not Len(Trim(mErrMessage)) = 0 Then
@@ -210,7 +211,7 @@ Module ADGLLink
                     mQuery = mQuery + "left join icitemctrl" & sYearTag & " d on d.ctrlcode=c.ctrlcode "
                     mQuery = mQuery + "where (b.iscancel Is null Or b.iscancel<=0) "
                     mQuery = mQuery + "And b.brancode=" & m_brancode & " and b.vochtype='" & m_vochtype & "' and b.vochno='" & m_vochno & "' "
-                    mQuery = mQuery + "group by b.brancode,b.vochtype,b.vochno,b.vochdate,d.conscode,a.vochno "
+                    mQuery = mQuery + "group by b.brancode,b.vochtype,b.vochno,b.vochdate,d.conscode,d.purccode,a.vochno "
 
                     mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                     If Not Len(Trim(mErrMessage)) = 0 Then
@@ -320,7 +321,7 @@ Module ADGLLink
                 mQuery = mQuery + "left join icitemctrl" & sYearTag & " d on d.ctrlcode=c.ctrlcode "
                 mQuery = mQuery + "where (b.iscancel Is null Or b.iscancel<=0) "
                 mQuery = mQuery + "And b.brancode=" & m_brancode & " and b.vochtype='" & m_vochtype & "' and b.vochno='" & m_vochno & "' "
-                mQuery = mQuery + "group by b.brancode,b.vochtype,b.vochno,b.vochdate,d.conscode,a.vochno "
+                mQuery = mQuery + "group by b.brancode,b.vochtype,b.vochno,b.vochdate,d.conscode,d.purccode,a.vochno "
 
                 mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                 If Not Len(Trim(mErrMessage)) = 0 Then

@@ -49,8 +49,8 @@ Module GLModule
                 Return msunitpref + "-" + mvochpref + "000001"
             Else
                 ' The next number is parsed from the fourth character onward of the current
-                ' maximum and padded to at least six digits.
-                Return msunitpref + "-" + Format(Val(Mid(dt.Rows(0)("maxvochno"), 4)) + 1, "000000")
+                ' maximum and padded to eight digits, so a prefix's leading zero stays.
+                Return msunitpref + "-" + Format(Val(Mid(dt.Rows(0)("maxvochno"), 4)) + 1, "00000000")
             End If
         Else
             Return msunitpref + "-" + mvochpref & "000001"
@@ -73,8 +73,8 @@ Module GLModule
                 Return msunitpref + "-" + mvochpref + "000001"
             Else
                 ' The next number is parsed from the seventh character onward of the current
-                ' maximum.
-                Return msunitpref + "-" + Format(Val(Mid(dt.Rows(0)("maxvochno"), 7)) + 1, "000000")
+                ' maximum and padded to eight digits, so a prefix's leading zero stays.
+                Return msunitpref + "-" + Format(Val(Mid(dt.Rows(0)("maxvochno"), 7)) + 1, "00000000")
             End If
         Else
             Return msunitpref + "-" + mvochpref & "000001"

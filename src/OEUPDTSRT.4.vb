@@ -104,16 +104,16 @@ Partial Public Class OEUpdtSRT
             mQuery = mQuery & "and vochno='" & Replace(Trim(vochno.Text), "'", "''") & "' "
             ' If the header row already exists, the insert is skipped and only the update below
             ' runs. Saving twice therefore never adds a second header.
-            If check_tranexist(dsnCompType, dsnCompStr, "glmast", mQuery) = True Then
+            If check_tranexist(dsnCompType, dsnCompStr, "glmast" & sYearTag, mQuery) = True Then
                 GoTo tagmsts
             End If
             ' The insert writes only the key and audit columns. Every other header field comes
             ' from the update at tagmsts, which runs for new and existing vouchers alike.
-            mQuery = "Insert Into glmast(brancode,vochtype,vochno,"
+            mQuery = "Insert Into glmast" & sYearTag & "(brancode,vochtype,vochno,"
             mQuery = mQuery & "iscancel,cancuser,cancdate,entruser,entrdate) "
             mQuery = mQuery & "Values(" & Val(brancode.Text) & ",'" & Replace(vochtype.Text, "'", "''") & "',"
             mQuery = mQuery & "'" & Replace(Trim(vochno.Text), "'", "''") & "',"
-            mQuery = mQuery & "0,'',''," & "'" & sUserId & "'," & "'" & Format(Now, "yyyyMMdd hh:mm") & "'"
+            mQuery = mQuery & "0,'',''," & "'" & sUserId & "'," & "'" & Format(Now, "yyyyMMdd HH:mm") & "'"
             mQuery = mQuery & ")"
             mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
             If Len(Trim(mErrMessage)) <= 0 Then
@@ -149,7 +149,7 @@ tagmsts:
                 mQuery = mQuery & "salesamnt=" & Val(nnetamnt.Text) & ","
                 mQuery = mQuery & "iscancel=0,cancuser='',cancdate=null,"
                 mQuery = mQuery & "updtuser='" & sUserId & "',"
-                mQuery = mQuery & "updtdate='" & Format(Now, "yyyy/MM/dd hh:mm") & "' "
+                mQuery = mQuery & "updtdate='" & Format(Now, "yyyy/MM/dd HH:mm") & "' "
                 mQuery = mQuery & "where vochtype='" & Replace(vochtype.Text, "'", "''") & "' and vochno='" & Replace(vochno.Text, "'", "''") & "' and brancode=" & Val(brancode.Text) & " "
                 mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                 If Len(Trim(mErrMessage)) > 0 Then
@@ -364,26 +364,25 @@ NxtRec:
                         Dim lnbatchrate As Double = 0
                         Dim lnbatchcostrate As Double = 0
                         Dim mItemTranno As Double = 0
-                        ' Item, quantity, net amount and tranno are read from grid row Rec while
-                        ' the loop runs over dsoR ordered by tranno. Both lists must therefore
-                        ' hold the same lines in the same order.
-                        If IsDBNull(DataGridView1.Rows(Rec).Cells("itemcode").Value) = True Then
+                        ' Item, quantity, net amount and tranno are read from the saved line Rec
+                        ' of dsoR, ordered by tranno.
+                        If IsDBNull(dsoR.Rows(Rec).Item("itemcode")) = True Then
                         Else
-                            mpartycode = Val(DataGridView1.Rows(Rec).Cells("itemcode").Value)
+                            mpartycode = Val(dsoR.Rows(Rec).Item("itemcode"))
                         End If
-                        If IsDBNull(DataGridView1.Rows(Rec).Cells("QTY").Value) = True Then
+                        If IsDBNull(dsoR.Rows(Rec).Item("QTY")) = True Then
                         Else
-                            mqty = Val(DataGridView1.Rows(Rec).Cells("QTY").Value)
+                            mqty = Val(dsoR.Rows(Rec).Item("QTY"))
                         End If
-                        If IsDBNull(DataGridView1.Rows(Rec).Cells("netamnt").Value) = True Then
+                        If IsDBNull(dsoR.Rows(Rec).Item("netamnt")) = True Then
                         Else
-                            mnetamnt = Val(DataGridView1.Rows(Rec).Cells("netamnt").Value)
+                            mnetamnt = Val(dsoR.Rows(Rec).Item("netamnt"))
                         End If
                         mrate = calcDiv(mnetamnt, mqty)
                         mItemTranno = 0
-                        If IsDBNull(DataGridView1.Rows(Rec).Cells("tranno").Value) = True Then
+                        If IsDBNull(dsoR.Rows(Rec).Item("tranno")) = True Then
                         Else
-                            mItemTranno = Val(DataGridView1.Rows(Rec).Cells("tranno").Value)
+                            mItemTranno = Val(dsoR.Rows(Rec).Item("tranno"))
                         End If
                         srnostr = ""
                         mQuery = ""
@@ -396,14 +395,14 @@ NxtRec:
                         mQuery = mQuery & "select dt.batchid,x.batchrate,sum(isnull(dt.batchqty,0)) as batchqty "
                         mQuery = mQuery & "from ("
                         mQuery = mQuery & "select a.batchid,sum(isnull(a.batchqty,0)) as batchqty "
-                        mQuery = mQuery & "from icbatchmast a where (a.iscancel is null or a.iscancel<=0) and a.itemcode=" & mpartycode & " "
+                        mQuery = mQuery & "from icbatchmast" & sYearTag & " a where (a.iscancel is null or a.iscancel<=0) and a.itemcode=" & mpartycode & " "
                         mQuery = mQuery & "group by a.batchid "
                         mQuery = mQuery & "union all "
                         mQuery = mQuery & "select a.batchid,sum(isnull(a.batchqty,0)*isnull(a.drcrsign,0)) "
-                        mQuery = mQuery & "from icbatchtran a where (a.iscancel is null or a.iscancel<=0) and a.itemcode=" & mpartycode & " "
+                        mQuery = mQuery & "from icbatchtran" & sYearTag & " a where (a.iscancel is null or a.iscancel<=0) and a.itemcode=" & mpartycode & " "
                         mQuery = mQuery & "group by a.batchid "
                         mQuery = mQuery & ") dt "
-                        mQuery = mQuery & "left join icbatchmast x on x.itemcode=" & mpartycode & " and x.batchid=dt.batchid "
+                        mQuery = mQuery & "left join icbatchmast" & sYearTag & " x on x.itemcode=" & mpartycode & " and x.batchid=dt.batchid "
                         mQuery = mQuery & "group by dt.batchid,x.batchrate "
                         mQuery = mQuery & "having sum(isnull(dt.batchqty,0))>0 "
                         mQuery = mQuery & "order by 1,2 "
@@ -424,7 +423,7 @@ NxtRec:
                             ' The returned quantity is taken from the batches in query order, and
                             ' each batch gets the smaller of its balance and what is still left.
                             ' For example, returning 12 against batches holding 7 and 10 writes 7
-                            ' and then 5. These rows carry drcrsign -1.
+                            ' and then 5. These rows carry drcrsign 1, as returned stock comes in.
                             If lnbatchqty > 0 And mqty > 0 Then
                                 If lnbatchqty > mqty Then
                                     lnbatchqty = mqty
@@ -435,7 +434,7 @@ NxtRec:
                                 mQuery = mQuery & "Values(" & Val(brancode.Text) & ",'" & Replace(vochtype.Text, "'", "''") & "','" & Replace(vochno.Text, "'", "''") & "',"
                                 mQuery = mQuery & "'" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
                                 mQuery = mQuery & mItemTranno & "," & Val(locacode.Text) & "," & mpartycode & ",'" & Replace(srnostr, "'", "''") & "',"
-                                mQuery = mQuery & lnbatchqty & ",-1,"
+                                mQuery = mQuery & lnbatchqty & ",1,"
                                 mQuery = mQuery & "0)"
                                 mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                                 If Len(Trim(mErrMessage)) > 0 Then

@@ -21,6 +21,7 @@ Partial Public Class OEUpdtSRT
             'clear all
             isCancel.Visible = False
             txtMessage.Text = ""
+            misErrors = 0
             corrcode.Text = ""
             prtyname.Text = ""
             telno.Text = ""
@@ -296,7 +297,8 @@ Partial Public Class OEUpdtSRT
         If AddMode = vbEmpty Then
             Dim mVochDate As Date = vochdate.Value
             ' If a cancellation has already failed (misErrors > 0), this exits before asking the
-            ' user again. The counter is reset only after the user answers Yes.
+            ' user again, until a voucher is shown afresh (RefrForm clears the counter with the
+            ' message). The counter is also reset after the user answers Yes.
             If misErrors > 0 Then Exit Sub
             Dim res
             res = MsgBox("Are You Sure, Cancel this document ?", MsgBoxStyle.YesNo, "Question")
@@ -320,7 +322,7 @@ Partial Public Class OEUpdtSRT
                     mQuery = "Update glmast" & sYearTag & " set "
                     mQuery = mQuery & "iscancel=1,"
                     mQuery = mQuery & "cancuser='" & Replace(sUserId, "'", "''") & "',"
-                    mQuery = mQuery & "cancdate='" & Format(Now, "yyyy/MM/dd hh:mm") & "' "
+                    mQuery = mQuery & "cancdate='" & Format(Now, "yyyy/MM/dd HH:mm") & "' "
                     mQuery = mQuery & "Where vochtype='" & Replace(vochtype.Text, "'", "''") & "' and vochno='" & Replace(vochno.Text, "'", "''") & "' and brancode=" & Val(brancode.Text) & " "
                     mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                 End If
@@ -334,8 +336,8 @@ Partial Public Class OEUpdtSRT
                     mQuery = mQuery & "iscancel=1 Where vochtype='" & Replace(vochtype.Text, "'", "''") & "' and vochno='" & Replace(vochno.Text, "'", "''") & "' and brancode=" & Val(brancode.Text) & " "
                     mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                 End If
-                ' The ledger link is removed whether or not the updates above succeeded.
-                Call ADGLLink.RemoveGLLink(brancode.Text, vochtype.Text, vochno.Text)
+                ' The ledger link is removed only when the updates above succeeded.
+                If Len(Trim(mErrMessage)) <= 0 Then Call ADGLLink.RemoveGLLink(brancode.Text, vochtype.Text, vochno.Text)
                 If Len(Trim(mErrMessage)) > 0 Then
                     misErrors = misErrors + 1
                     txtMessage.Text = mErrMessage

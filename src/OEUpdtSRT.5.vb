@@ -94,6 +94,7 @@ Partial Public Class OEUpdtSRT
                             If IsDBNull(icitemrate.Rows(0).Item("batchrate")) Then
                             Else
                                 mBatchno = Val(icitemrate.Rows(0).Item("batchrate"))
+                                mSaleRate = Val(mBatchno)
                             End If
                         End If
                         ' These steps must stay in this order, because each one reads the cell

@@ -115,7 +115,7 @@ Partial Public Class OEUpdtSRT
                                 mQuery = mQuery & "order by a.batchrate desc "
                                 mDtTbl1 = DBFunctions.getdata(dsnCompType, dsnCompStr, mQuery)
                                 ' With no rate row the sale price from the item master stays in
-                                ' force.
+                                ' force; a rate row's batchrate replaces it.
                                 If mDtTbl1.Rows.Count <= 0 Then
                                 Else
                                     If IsDBNull(mDtTbl.Rows(0).Item("saleprice")) Then
@@ -125,6 +125,7 @@ Partial Public Class OEUpdtSRT
                                     If IsDBNull(mDtTbl1.Rows(0).Item("batchrate")) Then
                                     Else
                                         mBatchRate = Val(mDtTbl1.Rows(0).Item("batchrate"))
+                                        mSalePrice = Val(mBatchRate)
                                     End If
                                 End If
 

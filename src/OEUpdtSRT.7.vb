@@ -302,11 +302,14 @@ Partial Public Class OEUpdtSRT
         Dim frm As New ShowReport
         With frm
             .CrystalReportViewer1.ReportSource = crp
-            ' 1 opens a preview window. Any other value sends the report straight to the printer.
+            ' 1 opens a preview window. Any other value sends the report straight to the printer,
+            ' then closes the report and disposes of the unseen window.
             If destout = 1 Then
                 .Show()
             Else
                 .CrystalReportViewer1.PrintReport()
+                crp.Close()
+                .Dispose()
             End If
         End With
     End Sub

@@ -96,7 +96,7 @@ Public Class JobTests
         AddLine(f, 102, 0, 12)
         Assert.Empty(Answer(Sub() f.cmdSav.PerformClick()))
         Assert.Equal("OW-CS-" & Format(Today, "yy") & "000001", f.vochno.Text)
-        Assert.Equal(1, Rows("select * from glmast where vochtype='SRT' and vochno=@p0 and corrcode='1010010001' and salesamnt=612.5 and refno='D''Souza 7'", f.vochno.Text).Rows.Count)
+        Assert.Equal(1, Rows("select * from glmast where vochtype='SRT' and vochno=@p0 and corrcode='1010010001' and salesamnt=583 and refno='D''Souza 7'", f.vochno.Text).Rows.Count)
         Assert.Equal("D'Souza 7", f.refno.Text)
         Assert.Equal(2, Rows("select * from ictran where vochno=@p0", f.vochno.Text).Rows.Count)
         Assert.Equal(3, Rows("select * from icbatchtran where vochno=@p0", f.vochno.Text).Rows.Count)

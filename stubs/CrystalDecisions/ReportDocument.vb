@@ -23,5 +23,11 @@ Namespace CrystalDecisions.CrystalReports.Engine
         Public Sub SetParameterValue(ByVal index As Integer, ByVal value As Object)
             Parameters(index) = value
         End Sub
+
+        ' Lets go of the rows and parameters once the report is done with.
+        Public Sub Close()
+            Data = Nothing
+            Parameters.Clear()
+        End Sub
     End Class
 End Namespace

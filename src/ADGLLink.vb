@@ -41,7 +41,8 @@ Module ADGLLink
         m_vochno = SqlText(m_vochno)
 
         ' Every table name gets sYearTag appended, so all statements here act on the same year's
-        ' set of tables.
+        ' set of tables. INT_ADD and INT_LESS rows stand under type INT, as GenrGLLink writes them.
+        If m_vochtype = "INT_ADD" Or m_vochtype = "INT_LESS" Then m_vochtype = "INT"
         mQuery = "update gltran" & sYearTag & " set iscancel=1 "
         mQuery = mQuery + "Where brancode=" & m_brancode & " and vochtype='" & m_vochtype & "' and vochno='" & m_vochno & "' "
         mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)

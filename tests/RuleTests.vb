@@ -175,6 +175,8 @@ Public Class RuleTests
         Assert.Equal({"1 1030010001 1010010002 100"}, Link(Rows(sql, "INT")))
         Assert.Equal({"1 5010010001 1030010001 65"}, Link(Rows(sql, "DSP")))
         Assert.Equal({"1 5010010001 1030010001 10"}, Link(Rows(sql, "ADJ")))
+        ADGLLink.RemoveGLLink("1", "INT_ADD", "T-1")
+        Assert.Equal(0, Rows("select * from gltranlink where vochtype='INT' and iscancel=0").Rows.Count)
     End Sub
 
     Private Function Link(ByVal dt As DataTable) As IEnumerable(Of String)

@@ -67,7 +67,7 @@ Partial Public Class OEUpdtSRT
                         Else
                             DataGridView1.CurrentRow.Cells("staxpct").Value = Val(icitems.Rows(0).Item("staxpct"))
                         End If
-                        Dim mBatchno As String = ""
+                        Dim mBatchRate As String = ""
                         Dim mSaleRate As Double = 0
                         If IsDBNull(icitems.Rows(0).Item("saleprice")) Then
                         Else
@@ -93,8 +93,8 @@ Partial Public Class OEUpdtSRT
                             End If
                             If IsDBNull(icitemrate.Rows(0).Item("batchrate")) Then
                             Else
-                                mBatchno = Val(icitemrate.Rows(0).Item("batchrate"))
-                                mSaleRate = Val(mBatchno)
+                                mBatchRate = Val(icitemrate.Rows(0).Item("batchrate"))
+                                mSaleRate = Val(mBatchRate)
                             End If
                         End If
                         ' These steps must stay in this order, because each one reads the cell

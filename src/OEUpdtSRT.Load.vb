@@ -90,7 +90,7 @@ Partial Public Class OEUpdtSRT
         Return Iret
     End Function
 
-    Private Sub OEUpdtSLS_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub OEUpdtSRT_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim ModuleName As String
         Dim dtCreated As String = ""
         ModuleName = Me.GetType().Assembly.GetName.Name

@@ -12,7 +12,7 @@ Partial Public Class OEUpdtSRT
 
     Private Sub RefrForm()
    
-        Dim Cmast, Camst As DataTable
+        Dim Cmast, Gmast As DataTable
         
         ' Fields are cleared when viewing or when starting a new voucher. When editing a loaded
         ' voucher (vbNull with CurRec > 0), this is skipped so the values already shown stay as
@@ -57,74 +57,74 @@ Partial Public Class OEUpdtSRT
                     ' are doubled so a quote in the text does not end the SQL literal. sYearTag
                     ' picks the table for the working year.
                     mQuery = "Select * from glmast" & sYearTag & " where vochtype='" & Replace(vochtype.Text, "'", "''") & "' and vochno='" & Replace(vochno.Text, "'", "''") & "' and brancode=" & Val(brancode.Text) & " "
-                    Camst = getdata(dsnCompType, dsnCompStr, mQuery)
+                    Gmast = getdata(dsnCompType, dsnCompStr, mQuery)
                     ' If no header row matches, the fields stay cleared from the block above.
-                    If Camst.Rows.Count >= 1 Then
-                        If IsDBNull(Camst.Rows(0).Item("isCancel")) Then
+                    If Gmast.Rows.Count >= 1 Then
+                        If IsDBNull(Gmast.Rows(0).Item("isCancel")) Then
                             isCancel.Visible = False
                         Else
                             ' This label is the form's record of a cancelled voucher. ButtRefr
                             ' reads its visibility to block edit, cancel, preview and print. Any
                             ' value above 0 counts as cancelled.
-                            isCancel.Visible = IIf(Val(Camst.Rows(0).Item("iscancel")) <= 0, False, True)
+                            isCancel.Visible = IIf(Val(Gmast.Rows(0).Item("iscancel")) <= 0, False, True)
                         End If
-                        If IsDBNull(Camst.Rows(0).Item("vochdate")) Then
+                        If IsDBNull(Gmast.Rows(0).Item("vochdate")) Then
                         Else
-                            vochdate.Value = Format(Camst.Rows(0).Item("vochdate"), sDTDefaultFMT).ToString
+                            vochdate.Value = Format(Gmast.Rows(0).Item("vochdate"), sDTDefaultFMT).ToString
                         End If
-                        If IsDBNull(Camst.Rows(0).Item("corrcode")) Then
+                        If IsDBNull(Gmast.Rows(0).Item("corrcode")) Then
                             corrcode.Text = ""
                         Else
-                            corrcode.Text = Camst.Rows(0).Item("corrcode")
+                            corrcode.Text = Gmast.Rows(0).Item("corrcode")
                         End If
-                        If IsDBNull(Camst.Rows(0).Item("refno")) Then
+                        If IsDBNull(Gmast.Rows(0).Item("refno")) Then
                             refno.Text = ""
                         Else
-                            refno.Text = Camst.Rows(0).Item("refno")
+                            refno.Text = Gmast.Rows(0).Item("refno")
                         End If
-                        If IsDBNull(Camst.Rows(0).Item("remarks")) Then
+                        If IsDBNull(Gmast.Rows(0).Item("remarks")) Then
                             remarks.Text = ""
                         Else
-                            remarks.Text = Camst.Rows(0).Item("remarks")
+                            remarks.Text = Gmast.Rows(0).Item("remarks")
                         End If
-                        If IsDBNull(Camst.Rows(0).Item("cartamnt")) Then
+                        If IsDBNull(Gmast.Rows(0).Item("cartamnt")) Then
                             cartamnt.Text = 0
                         Else
-                            cartamnt.Text = Val(Camst.Rows(0).Item("cartamnt"))
+                            cartamnt.Text = Val(Gmast.Rows(0).Item("cartamnt"))
                         End If
                         ' A null discount keeps the 0 set during clearing.
-                        If IsDBNull(Camst.Rows(0).Item("invdisca")) Then
+                        If IsDBNull(Gmast.Rows(0).Item("invdisca")) Then
                         Else
-                            invdisca.Text = Val(Camst.Rows(0).Item("invdisca"))
+                            invdisca.Text = Val(Gmast.Rows(0).Item("invdisca"))
                         End If
-                        If IsDBNull(Camst.Rows(0).Item("invdiscp")) Then
+                        If IsDBNull(Gmast.Rows(0).Item("invdiscp")) Then
                         Else
-                            invdiscp.Text = Val(Camst.Rows(0).Item("invdiscp"))
+                            invdiscp.Text = Val(Gmast.Rows(0).Item("invdiscp"))
                         End If
-                        spercode.Text = IIf(IsDBNull(Camst.Rows(0).Item("spercode")), "", Camst.Rows(0).Item("spercode"))
-                        sperdesc.Text = IIf(IsDBNull(Camst.Rows(0).Item("sperdesc")), "", Camst.Rows(0).Item("sperdesc"))
-                        If IsDBNull(Camst.Rows(0).Item("locacode")) Then
+                        spercode.Text = IIf(IsDBNull(Gmast.Rows(0).Item("spercode")), "", Gmast.Rows(0).Item("spercode"))
+                        sperdesc.Text = IIf(IsDBNull(Gmast.Rows(0).Item("sperdesc")), "", Gmast.Rows(0).Item("sperdesc"))
+                        If IsDBNull(Gmast.Rows(0).Item("locacode")) Then
                             locacode.Text = 0
                         Else
-                            locacode.Text = Camst.Rows(0).Item("locacode")
+                            locacode.Text = Gmast.Rows(0).Item("locacode")
                         End If
-                        If IsDBNull(Camst.Rows(0).Item("locaprefix")) Then
+                        If IsDBNull(Gmast.Rows(0).Item("locaprefix")) Then
                             locaprefix.Text = ""
                         Else
-                            locaprefix.Text = Camst.Rows(0).Item("locaprefix")
+                            locaprefix.Text = Gmast.Rows(0).Item("locaprefix")
                         End If
                         ' The combo is set only for a positive code. A 0 leaves its current
                         ' selection unchanged.
                         If Val(locacode.Text) > 0 Then locadesc.SelectedValue = Val(locacode.Text)
-                        If IsDBNull(Camst.Rows(0).Item("sunitcode")) Then
+                        If IsDBNull(Gmast.Rows(0).Item("sunitcode")) Then
                             sunitcode.Text = 0
                         Else
-                            sunitcode.Text = Camst.Rows(0).Item("sunitcode")
+                            sunitcode.Text = Gmast.Rows(0).Item("sunitcode")
                         End If
-                        If IsDBNull(Camst.Rows(0).Item("sunitprefix")) Then
+                        If IsDBNull(Gmast.Rows(0).Item("sunitprefix")) Then
                             sunitprefix.Text = ""
                         Else
-                            sunitprefix.Text = Camst.Rows(0).Item("sunitprefix")
+                            sunitprefix.Text = Gmast.Rows(0).Item("sunitprefix")
                         End If
                         If Val(sunitcode.Text) > 0 Then sunitdesc.SelectedValue = Val(sunitcode.Text)
                     End If

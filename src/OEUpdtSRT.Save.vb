@@ -178,13 +178,13 @@ tagmsts:
                 ' single exec_sql call further down. Grid rows with a null itemcode are skipped.
                 For I As Integer = 0 To DataGridView1.Rows.Count - 1
                     If IsDBNull(DataGridView1.Rows(I).Cells("itemcode").Value) = True Then GoTo NxtRec
-                    Dim lnpartycode As Double = 0
-                    lnpartycode = Val(DataGridView1.Rows(I).Cells("itemcode").Value)
+                    Dim lnitemcode As Double = 0
+                    lnitemcode = Val(DataGridView1.Rows(I).Cells("itemcode").Value)
                     Dim lnAvgCostRate As Double = 0
                     Dim lnqty As Double = 0
                     ' The average cost rate is looked up per line, with this voucher's type and
                     ' number passed along.
-                    lnAvgCostRate = GetCostRate(Val(brancode.Text), lnpartycode, vochtype.Text, vochno.Text)
+                    lnAvgCostRate = GetCostRate(Val(brancode.Text), lnitemcode, vochtype.Text, vochno.Text)
                     srnostr = ""
                     ' A row with no tranno is stored with line number 0.
                     mtranno = 0
@@ -355,7 +355,7 @@ NxtRec:
                 Dim dsoR As DataTable = getdata(dsnCompType, dsnCompStr, mQuery)
                 For Rec As Integer = 0 To dsoR.Rows.Count - 1
                     If IsDBNull(dsoR.Rows(Rec).Item("itemcode")) = False Then
-                        Dim mpartycode As Double = 0
+                        Dim mitemcode As Double = 0
                         Dim mqty As Double = 0
                         Dim mnetamnt As Double = 0
                         Dim mrate As Double = 0
@@ -368,7 +368,7 @@ NxtRec:
                         ' of dsoR, ordered by tranno.
                         If IsDBNull(dsoR.Rows(Rec).Item("itemcode")) = True Then
                         Else
-                            mpartycode = Val(dsoR.Rows(Rec).Item("itemcode"))
+                            mitemcode = Val(dsoR.Rows(Rec).Item("itemcode"))
                         End If
                         If IsDBNull(dsoR.Rows(Rec).Item("QTY")) = True Then
                         Else
@@ -395,14 +395,14 @@ NxtRec:
                         mQuery = mQuery & "select dt.batchid,x.batchrate,sum(isnull(dt.batchqty,0)) as batchqty "
                         mQuery = mQuery & "from ("
                         mQuery = mQuery & "select a.batchid,sum(isnull(a.batchqty,0)) as batchqty "
-                        mQuery = mQuery & "from icbatchmast" & sYearTag & " a where (a.iscancel is null or a.iscancel<=0) and a.itemcode=" & mpartycode & " "
+                        mQuery = mQuery & "from icbatchmast" & sYearTag & " a where (a.iscancel is null or a.iscancel<=0) and a.itemcode=" & mitemcode & " "
                         mQuery = mQuery & "group by a.batchid "
                         mQuery = mQuery & "union all "
                         mQuery = mQuery & "select a.batchid,sum(isnull(a.batchqty,0)*isnull(a.drcrsign,0)) "
-                        mQuery = mQuery & "from icbatchtran" & sYearTag & " a where (a.iscancel is null or a.iscancel<=0) and a.itemcode=" & mpartycode & " "
+                        mQuery = mQuery & "from icbatchtran" & sYearTag & " a where (a.iscancel is null or a.iscancel<=0) and a.itemcode=" & mitemcode & " "
                         mQuery = mQuery & "group by a.batchid "
                         mQuery = mQuery & ") dt "
-                        mQuery = mQuery & "left join icbatchmast" & sYearTag & " x on x.itemcode=" & mpartycode & " and x.batchid=dt.batchid "
+                        mQuery = mQuery & "left join icbatchmast" & sYearTag & " x on x.itemcode=" & mitemcode & " and x.batchid=dt.batchid "
                         mQuery = mQuery & "group by dt.batchid,x.batchrate "
                         mQuery = mQuery & "having sum(isnull(dt.batchqty,0))>0 "
                         mQuery = mQuery & "order by 1,2 "
@@ -433,7 +433,7 @@ NxtRec:
                                 mQuery = mQuery & "tranno,locacode,itemcode,batchid,batchqty,drcrsign,iscancel) "
                                 mQuery = mQuery & "Values(" & Val(brancode.Text) & ",'" & Replace(vochtype.Text, "'", "''") & "','" & Replace(vochno.Text, "'", "''") & "',"
                                 mQuery = mQuery & "'" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
-                                mQuery = mQuery & mItemTranno & "," & Val(locacode.Text) & "," & mpartycode & ",'" & Replace(srnostr, "'", "''") & "',"
+                                mQuery = mQuery & mItemTranno & "," & Val(locacode.Text) & "," & mitemcode & ",'" & Replace(srnostr, "'", "''") & "',"
                                 mQuery = mQuery & lnbatchqty & ",1,"
                                 mQuery = mQuery & "0)"
                                 mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
@@ -450,7 +450,7 @@ NxtRec:
                             mQuery = mQuery & "tranno,locacode,itemcode,batchid,batchqty,drcrsign,iscancel) "
                             mQuery = mQuery & "Values(" & Val(brancode.Text) & ",'" & Replace(vochtype.Text, "'", "''") & "','" & Replace(vochno.Text, "'", "''") & "',"
                             mQuery = mQuery & "'" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
-                            mQuery = mQuery & mItemTranno & "," & Val(locacode.Text) & "," & mpartycode & ",'" & "no-batch',"
+                            mQuery = mQuery & mItemTranno & "," & Val(locacode.Text) & "," & mitemcode & ",'" & "no-batch',"
                             mQuery = mQuery & mqty & ",1,"
                             mQuery = mQuery & "0)"
                             mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)

@@ -44,7 +44,7 @@ Partial Public Class OEUpdtSRT
         nnetamnt.Text = Val(tnetamnt.Text) + Val(cartamnt.Text)
         On Error GoTo 0
     End Sub
-    Private Sub cartamnt_TextChanged_1(sender As Object, e As EventArgs) Handles cartamnt.TextChanged
+    Private Sub cartamnt_TextChanged(sender As Object, e As EventArgs) Handles cartamnt.TextChanged
         ' Handlers that check AddMode below 1 do nothing while a record is only being viewed or
         ' loaded. Filling controls therefore does not recalculate totals or overwrite codes.
         If AddMode < 1 Then Exit Sub

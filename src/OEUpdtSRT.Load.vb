@@ -52,7 +52,7 @@ Partial Public Class OEUpdtSRT
         Select Case intKeyPress
             Case Keys.Enter
                 Dim strCtrlType As String
-                strCtrlType = Me.ActiveControl.GetType.Name.Trim.ToString.ToUpper
+                strCtrlType = Me.ActiveControl.GetType.Name.Trim.ToUpper
                 Select Case strCtrlType
                     Case "NumericUpDown".ToUpper
                         ' Enter on these controls is turned into Tab, moving focus to the next
@@ -115,7 +115,7 @@ Partial Public Class OEUpdtSRT
         vochtype.Text = sFormpara
         ' The date goes through sDTDefaultFMT as text, so any part the format leaves out, such as
         ' the time, is dropped.
-        mCurrDate = Format(Date.Now, sDTDefaultFMT).ToString
+        mCurrDate = Format(Date.Now, sDTDefaultFMT)
         Me.KeyPreview = True
         ' The branch switch button shows only when the company has more than one branch.
         cmdSwBranch.Visible = snoofbranches > 1
@@ -143,8 +143,7 @@ Partial Public Class OEUpdtSRT
     End Sub
 
     Private Sub BindSalePersons()
-        Dim dt As New DataTable
-        dt = GetSalePersons()
+        Dim dt As DataTable = GetSalePersons()
         sperdesc.DisplayMember = "acctdesc"
         sperdesc.ValueMember = "acctcode"
         sperdesc.DataSource = dt.DefaultView
@@ -156,8 +155,7 @@ Partial Public Class OEUpdtSRT
     End Sub
 
     Private Sub BindSalesUnits()
-        Dim dt As New DataTable
-        dt = GetSalesUnits()
+        Dim dt As DataTable = GetSalesUnits()
         sunitdesc.DisplayMember = "sunitdesc"
         sunitdesc.ValueMember = "sunitcode"
         sunitdesc.DataSource = dt.DefaultView
@@ -172,8 +170,7 @@ Partial Public Class OEUpdtSRT
     End Sub
 
     Private Sub BindLocations()
-        Dim dt As New DataTable
-        dt = GetLocations()
+        Dim dt As DataTable = GetLocations()
         locadesc.DisplayMember = "locadesc"
         locadesc.ValueMember = "locacode"
         locadesc.DataSource = dt.DefaultView

@@ -42,7 +42,7 @@ Partial Public Class OEUpdtSRT
             If CurRec <= 0 Then
                 If AddMode = vbNull Then
                     vochno.Text = "**NEW**"
-                    vochdate.Value = Format(mCurrDate, sDTDefaultFMT).ToString
+                    vochdate.Value = Format(mCurrDate, sDTDefaultFMT)
                     locacode.Text = locadesc.SelectedValue
                     ' The prefix is read only from a location that is not cancelled. Val turns an
                     ' empty or non-numeric code into 0, and 0 is unlikely to match any row.
@@ -70,7 +70,7 @@ Partial Public Class OEUpdtSRT
                         End If
                         If IsDBNull(Gmast.Rows(0).Item("vochdate")) Then
                         Else
-                            vochdate.Value = Format(Gmast.Rows(0).Item("vochdate"), sDTDefaultFMT).ToString
+                            vochdate.Value = Format(Gmast.Rows(0).Item("vochdate"), sDTDefaultFMT)
                         End If
                         If IsDBNull(Gmast.Rows(0).Item("corrcode")) Then
                             corrcode.Text = ""

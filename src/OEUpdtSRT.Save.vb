@@ -125,7 +125,7 @@ Partial Public Class OEUpdtSRT
 tagmsts:
             If Len(Trim(mErrMessage)) <= 0 Then
                 mQuery = "Update glmast" & sYearTag & " Set "
-                mQuery = mQuery & "vochdate='" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
+                mQuery = mQuery & "vochdate='" & Format(vochdate.Value, "yyyy/MM/dd") & "',"
                 mQuery = mQuery & "locacode=" & Val(locacode.Text) & ","
                 mQuery = mQuery & "locadesc='" & Trim(Replace(locadesc.Text, "'", "''")) & "',"
                 mQuery = mQuery & "locaprefix='" & Replace(locaprefix.Text, "'", "''") & "',"
@@ -202,7 +202,7 @@ tagmsts:
                     llstr = llstr & "iscancel) "
                     llstr = llstr & "Values(" & Val(brancode.Text) & ",'" & Replace(vochtype.Text, "'", "''") & "','" & Replace(vochno.Text, "'", "''") & "',"
                     llstr = llstr & mtranno & ","
-                    llstr = llstr & "'" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
+                    llstr = llstr & "'" & Format(vochdate.Value, "yyyy/MM/dd") & "',"
                     llstr = llstr & Val(locacode.Text) & ","
                     If IsDBNull(DataGridView1.Rows(I).Cells("itemcode").Value) = True Then
                         llstr = llstr & "0,"
@@ -357,14 +357,10 @@ NxtRec:
                     If IsDBNull(dsoR.Rows(Rec).Item("itemcode")) = False Then
                         Dim mitemcode As Double = 0
                         Dim mqty As Double = 0
-                        Dim mnetamnt As Double = 0
-                        Dim mrate As Double = 0
                         srnostr = ""
                         Dim lnbatchqty As Double = 0
-                        Dim lnbatchrate As Double = 0
-                        Dim lnbatchcostrate As Double = 0
                         Dim mItemTranno As Double = 0
-                        ' Item, quantity, net amount and tranno are read from the saved line Rec
+                        ' Item, quantity and tranno are read from the saved line Rec
                         ' of dsoR, ordered by tranno.
                         If IsDBNull(dsoR.Rows(Rec).Item("itemcode")) = True Then
                         Else
@@ -374,11 +370,6 @@ NxtRec:
                         Else
                             mqty = Val(dsoR.Rows(Rec).Item("QTY"))
                         End If
-                        If IsDBNull(dsoR.Rows(Rec).Item("netamnt")) = True Then
-                        Else
-                            mnetamnt = Val(dsoR.Rows(Rec).Item("netamnt"))
-                        End If
-                        mrate = calcDiv(mnetamnt, mqty)
                         mItemTranno = 0
                         If IsDBNull(dsoR.Rows(Rec).Item("tranno")) = True Then
                         Else
@@ -410,8 +401,6 @@ NxtRec:
                         For Bk As Integer = 0 To dsoBK.Rows.Count - 1
                             srnostr = ""
                             lnbatchqty = 0
-                            lnbatchrate = 0
-                            lnbatchcostrate = 0
                             If IsDBNull(dsoBK.Rows(Bk).Item("batchid")) = True Then
                             Else
                                 srnostr = dsoBK.Rows(Bk).Item("batchid")
@@ -432,7 +421,7 @@ NxtRec:
                                 mQuery = "Insert Into icbatchtran" & sYearTag & "(brancode,vochtype,vochno,vochdate,"
                                 mQuery = mQuery & "tranno,locacode,itemcode,batchid,batchqty,drcrsign,iscancel) "
                                 mQuery = mQuery & "Values(" & Val(brancode.Text) & ",'" & Replace(vochtype.Text, "'", "''") & "','" & Replace(vochno.Text, "'", "''") & "',"
-                                mQuery = mQuery & "'" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
+                                mQuery = mQuery & "'" & Format(vochdate.Value, "yyyy/MM/dd") & "',"
                                 mQuery = mQuery & mItemTranno & "," & Val(locacode.Text) & "," & mitemcode & ",'" & Replace(srnostr, "'", "''") & "',"
                                 mQuery = mQuery & lnbatchqty & ",1,"
                                 mQuery = mQuery & "0)"
@@ -449,7 +438,7 @@ NxtRec:
                             mQuery = "Insert Into icbatchtran" & sYearTag & "(brancode,vochtype,vochno,vochdate,"
                             mQuery = mQuery & "tranno,locacode,itemcode,batchid,batchqty,drcrsign,iscancel) "
                             mQuery = mQuery & "Values(" & Val(brancode.Text) & ",'" & Replace(vochtype.Text, "'", "''") & "','" & Replace(vochno.Text, "'", "''") & "',"
-                            mQuery = mQuery & "'" & Format(vochdate.Value, "yyyy/MM/dd").ToString & "',"
+                            mQuery = mQuery & "'" & Format(vochdate.Value, "yyyy/MM/dd") & "',"
                             mQuery = mQuery & mItemTranno & "," & Val(locacode.Text) & "," & mitemcode & ",'" & "no-batch',"
                             mQuery = mQuery & mqty & ",1,"
                             mQuery = mQuery & "0)"

@@ -30,13 +30,10 @@ Partial Public Class OEUpdtSRT
         ' A non-zero percentage overrides any hand-typed invoice discount amount. Example: net
         ' 1000 at 5% gives 50. Math.Round with no mode rounds halves to even, so 12.5 becomes 12.
         If Not Val(invdiscp.Text) = 0 Then
-            Dim pct As Double = Val(gnetamnt.Text)
-            Dim amt As Double = 0
-            amt = Math.Round(pct * calcDiv(Val(invdiscp.Text), 100), 0)
             ' Setting this text raises invdisca_TextChanged, which runs RefrTotal again. The
             ' second pass produces the same text, so TextChanged does not fire again and the loop
             ' stops.
-            invdisca.Text = amt
+            invdisca.Text = Math.Round(Val(gnetamnt.Text) * calcDiv(Val(invdiscp.Text), 100), 0)
         End If
         tnetamnt.Text = Val(gnetamnt.Text) - Val(invdisca.Text)
         ' The freight/carriage amount is added after the invoice discount, so the discount never
@@ -86,10 +83,9 @@ Partial Public Class OEUpdtSRT
         Next
     End Function
     Private Sub ShowStock()
-        Dim dt1 As DataTable, row As Integer
+        Dim dt1 As DataTable
         Dim dt As DataTable
 
-        row = 0
         ' This is per branch and store and covers only dates up to the voucher date. Unlike
         ' GetStock, the current voucher's own lines are included.
         mQuery = "select a.brancode,a.locacode,b.LocaDesc as StoreName,sum(isnull(a.qty,0)*isnull(a.drcrsign,0)) as Stock "
@@ -262,7 +258,6 @@ Partial Public Class OEUpdtSRT
         mQuery = mQuery & "and a.vochtype='" & Replace(vochtype.Text, "'", "''") & "' "
         mQuery = mQuery & "and a.vochno='" & Replace(vochno.Text, "'", "''") & "' "
         mQuery = mQuery & "order by b.tranno"
-        dt = New DataTable("RptTable")
         dt = getdata(dsnCompType, dsnCompStr, mQuery)
 
         ' The cursor is reset before the message, so it does not stay in the busy state.

@@ -9,8 +9,8 @@ Partial Public Class OEUpdtSRT
     End Sub
 
     Private Sub DataGridView1_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
-        ' Only runs in add or edit mode (AddMode of 1 or more).
-        If AddMode < 1 Then Exit Sub
+        ' Only runs in add or edit mode (AddMode vbNull or above).
+        If AddMode < vbNull Then Exit Sub
         With DataGridView1
             If .Rows.Count < 1 Then Exit Sub
             ' Only the H_ITEMCODE column opens the item picker. The name is upper-cased, so its
@@ -115,7 +115,7 @@ Partial Public Class OEUpdtSRT
                 End If
                 ' The text boxes are refreshed from the row even when the lookup failed, and only
                 ' then is stock shown.
-                If AddMode >= 1 Then
+                If AddMode >= vbNull Then
                     If IsDBNull(DataGridView1.CurrentRow.Cells("itemcode").Value) Then
                         itemcode.Text = 0
                     Else
@@ -133,7 +133,7 @@ Partial Public Class OEUpdtSRT
     End Sub
 
     Private Sub DataGridView1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGridView1.KeyDown
-        If AddMode < 1 Then Exit Sub
+        If AddMode < vbNull Then Exit Sub
         Select Case e.KeyCode
             Case Keys.F2
                 With DataGridView1

@@ -18,9 +18,9 @@ Partial Public Class OEUpdtSRT
     ''' </summary>
     Private Sub DataGridView1_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellEndEdit
 #Enable Warning IDE1006 ' Naming Styles
-        ' Runs only while AddMode is 1 or more. The grid must also be editable and have rows,
-        ' otherwise the totals are left unchanged.
-        If AddMode >= 1 Then
+        ' Runs only while AddMode is vbNull or above. The grid must also be editable and have
+        ' rows, otherwise the totals are left unchanged.
+        If AddMode >= vbNull Then
             If DataGridView1.ReadOnly = False And DataGridView1.RowCount > 0 Then
                 Dim mDtTbl As DataTable
                 Dim mDtTbl1 As DataTable
@@ -148,7 +148,7 @@ Partial Public Class OEUpdtSRT
                                 DataGridView1.CurrentRow.Cells("netamnt").Value = Math.Round(Val(DataGridView1.CurrentRow.Cells("amount").Value) - Val(DataGridView1.CurrentRow.Cells("discamnt").Value) + Val(DataGridView1.CurrentRow.Cells("staxamnt").Value), 2)
                             End If
                         End If
-                        If (AddMode) >= 1 Then
+                        If AddMode >= vbNull Then
                             ' A null code cell shows as 0 in the item code box.
                             If IsDBNull(DataGridView1.CurrentRow.Cells("itemcode").Value) Then
                                 itemcode.Text = 0

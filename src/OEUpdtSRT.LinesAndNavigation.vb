@@ -31,7 +31,7 @@ Partial Public Class OEUpdtSRT
     End Sub
 
     Private Sub BAdd1_Click(sender As Object, e As EventArgs) Handles BAdd1.Click
-        If AddMode < 1 Then Exit Sub
+        If AddMode < vbNull Then Exit Sub
         ' The new line's number follows the last line's.
         Dim mLast As Double = 0
         If DataGridView1.Rows.Count > 0 Then mLast = Val(DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells("tranno").Value)
@@ -45,13 +45,13 @@ Partial Public Class OEUpdtSRT
     End Sub
 
     Private Sub BDel1_Click(sender As Object, e As EventArgs) Handles BDel1.Click
-        If AddMode < 1 Or DataGridView1.CurrentRow Is Nothing Then Exit Sub
+        If AddMode < vbNull Or DataGridView1.CurrentRow Is Nothing Then Exit Sub
         CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Delete()
         RefrTotal()
     End Sub
 
     Private Sub DataGridView1_Click(sender As Object, e As EventArgs) Handles DataGridView1.Click
-        If AddMode < 1 Or DataGridView1.CurrentRow Is Nothing Then Exit Sub
+        If AddMode < vbNull Or DataGridView1.CurrentRow Is Nothing Then Exit Sub
         If IsDBNull(DataGridView1.CurrentRow.Cells("itemcode").Value) Then
             itemcode.Text = 0
         Else

@@ -42,13 +42,13 @@ Partial Public Class OEUpdtSRT
         On Error GoTo 0
     End Sub
     Private Sub cartamnt_TextChanged(sender As Object, e As EventArgs) Handles cartamnt.TextChanged
-        ' Handlers that check AddMode below 1 do nothing while a record is only being viewed or
-        ' loaded. Filling controls therefore does not recalculate totals or overwrite codes.
-        If AddMode < 1 Then Exit Sub
+        ' Handlers that check AddMode below vbNull do nothing while a record is only being viewed
+        ' or loaded. Filling controls therefore does not recalculate totals or overwrite codes.
+        If AddMode < vbNull Then Exit Sub
         RefrTotal()
     End Sub
     Private Sub sperdesc_SelectedIndexChanged(sender As Object, e As EventArgs) Handles sperdesc.SelectedIndexChanged
-        If AddMode < 1 Then Exit Sub
+        If AddMode < vbNull Then Exit Sub
         spercode.Text = sperdesc.SelectedValue
     End Sub
     Private Sub ExitToolStripMenuItem2_Click(sender As Object, e As EventArgs) Handles ExitToolStripMenuItem2.Click
@@ -144,7 +144,7 @@ Partial Public Class OEUpdtSRT
     Private Sub cmdSwBranch_Click(sender As Object, e As EventArgs) Handles cmdSwBranch.Click
         ' The branch can be switched only when not adding or editing. InitReco then reloads the
         ' form for the new branch.
-        If AddMode > 0 Then Exit Sub
+        If AddMode > vbEmpty Then Exit Sub
         Dim retval As String = ""
 
         retval = HelpShow("brancode", Me.Name, brancode.Text, "brancode", "")
@@ -157,12 +157,12 @@ Partial Public Class OEUpdtSRT
         Me.Close()
     End Sub
     Private Sub invdiscp_TextChanged(sender As Object, e As EventArgs) Handles invdiscp.TextChanged
-        If AddMode < 1 Then Exit Sub
+        If AddMode < vbNull Then Exit Sub
         RefrTotal()
     End Sub
 
     Private Sub invdisca_TextChanged(sender As Object, e As EventArgs) Handles invdisca.TextChanged
-        If AddMode < 1 Then Exit Sub
+        If AddMode < vbNull Then Exit Sub
         RefrTotal()
     End Sub
 
@@ -171,18 +171,18 @@ Partial Public Class OEUpdtSRT
     End Sub
 
     Private Sub sunitdesc_SelectedIndexChanged(sender As Object, e As EventArgs) Handles sunitdesc.SelectedIndexChanged
-        If AddMode < 1 Then Exit Sub
+        If AddMode < vbNull Then Exit Sub
         sunitcode.Text = sunitdesc.SelectedValue
         ' The prefix stored here later decides which report layout RefrPrnt uses.
         sunitprefix.Text = getitem(dsnCompType, dsnCompStr, "select top 1 isnull(sunitprefix,'') as sunitprefix from glsalesunits where isnull(iscancel,0)<=0 and sunitcode=" & Val(sunitcode.Text) & "")
     End Sub
     Private Sub h_corrcode_Click(sender As Object, e As EventArgs) Handles h_corrcode.Click
-        If AddMode < 1 Then Exit Sub
+        If AddMode < vbNull Then Exit Sub
         corrcode.Text = HelpShow("custcode", Me.Name, corrcode.Text, "acctcode", "")
         corrcode.Focus()
     End Sub
     Private Sub corrcode_KeyDown(sender As Object, e As KeyEventArgs) Handles corrcode.KeyDown
-        If AddMode < 1 Then Exit Sub
+        If AddMode < vbNull Then Exit Sub
         If e.KeyCode = Keys.F2 Then
             corrcode.Text = HelpShow("custcode", Me.Name, corrcode.Text, "acctcode", "")
             corrcode.Focus()
@@ -190,7 +190,7 @@ Partial Public Class OEUpdtSRT
     End Sub
     Private Sub corrcode_LostFocus(sender As Object, e As EventArgs) Handles corrcode.LostFocus
         Dim dt As DataTable
-        If AddMode < 1 Then Exit Sub
+        If AddMode < vbNull Then Exit Sub
 
         ' Name and phone are cleared first, so an invalid or empty code never leaves the previous
         ' party's details showing.
@@ -310,7 +310,7 @@ Partial Public Class OEUpdtSRT
     End Sub
 
     Private Sub locadesc_SelectedIndexChanged(sender As Object, e As EventArgs) Handles locadesc.SelectedIndexChanged
-        If AddMode < 1 Then Exit Sub
+        If AddMode < vbNull Then Exit Sub
         locacode.Text = locadesc.SelectedValue
         ' The prefix is looked up from the store table, and a cancelled store gives no prefix.
         locaprefix.Text = getitem(dsnCompType, dsnCompStr, "select top 1 isnull(locaprefix,'') as locaprefix from icloca where isnull(iscancel,0)<=0 and locacode=" & Val(locacode.Text) & "")

@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-''' <summary>One test for each job of the Sales Returns form, through its controls.</summary>
+''' <summary>One test for each thing the Sales Returns form does, through its controls.</summary>
 Public Class JobTests
     Private Shared ReadOnly Line101 As Object() = {101, 2, 3}
 

@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-''' <summary>The rules that the jobs rest on: line and total arithmetic, save refusals, numbering,
+''' <summary>The rules under the form's work: line and total arithmetic, save refusals, numbering,
 ''' the batch spread, the ledger link, cancelling, stock and the ledger helpers.</summary>
 Public Class RuleTests
 

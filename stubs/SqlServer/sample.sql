@@ -1,4 +1,4 @@
--- Sample master data for the SQL Server stand-in, so that the jobs of TELREREN can be tried.
+-- Sample master data for the SQL Server stand-in, so that the Sales Returns form can be tried.
 insert into adbranches values (1, 'Head Office', 0), (2, 'North Branch', 0);
 
 insert into glsalesunits (sunitcode, sunitdesc, sunitprefix, sunitbrief, address, telno, city, country, iscancel) values
